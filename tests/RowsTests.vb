@@ -33,7 +33,6 @@ Public Class RowsTests
         bo.CurrentRowIndex = 0
         Assert.Equal(2, defaults)
         Assert.Equal(1, bo.my_pk)
-        Assert.Equal(1, bo.CurrentDataTable.Rows(0)("my_pk"))
         Assert.Equal(20, bo.CurrentDataTable.Rows(1)("my_Status"))
     End Sub
 

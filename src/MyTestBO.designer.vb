@@ -199,8 +199,8 @@ Partial Public Class MyTestBO
         _FieldLengths.Add("my_Status", 4)
 
         _FieldNativeDbTypes = New Dictionary(Of String, Integer)(2)
-        _FieldNativeDbTypes.Add("my_pk", 8)
-        _FieldNativeDbTypes.Add("my_Status", 8)
+        _FieldNativeDbTypes.Add("my_pk", SqlDbType.Int)
+        _FieldNativeDbTypes.Add("my_Status", SqlDbType.Int)
 
         _FieldPermissionKeys = New Dictionary(Of String, String)(2)
     End Sub
